@@ -2,6 +2,9 @@ Imports Microsoft.VisualBasic.CompilerServices
 
 Module Module1
 
+    Sub Main()
+        DynamicTest()
+    End Sub
 
     Public Sub DynamicTest()
 
