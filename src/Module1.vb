@@ -54,7 +54,7 @@ Module Module1
                     ' continues.
                     Console.ReadLine()
                     ' Debug the issue if needed
-                    Dim vbDebug As Boolean = LikeOperator.LikeString(sourceString, pattern, CompareMethod.Binary)
+                    Dim vbDebug As Boolean = LikeOperator.LikeString(sourceString, pattern, compareMethod)
                 Else
                     Console.WriteLine($"{index} PASSED -> Source: '{sourceString}' Pattern: '{pattern}'")
                 End If
