@@ -74,7 +74,7 @@ Module Module1
     Public Function GenerateRandomString(ByVal rand As Random, Optional ByVal length As Integer = 6) As String
         Dim chars = "abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789@#$%^&*()ßæŒ"
         ' Each of the length positions draws one character independently, so repeats are possible.
-        Return New String(Enumerable.Repeat(chars, length).[Select](Function(s) s(rand.[Next](s.Length))).ToArray())
+        Return New String(Enumerable.Repeat(chars, length).Select(Function(s) s(rand.Next(s.Length))).ToArray())
     End Function
 
     ' Helper function to generate a random pattern
@@ -84,26 +84,26 @@ Module Module1
         Dim pattern As String = source
         ' Include the '?' character in the pattern generation
         ' Randomly choose between 0 or 1
-        If rand.[Next](2) = 0 Then
+        If rand.Next(2) = 0 Then
             ' Replace a random character in the pattern with "?"
-            pattern = pattern.Replace(pattern(rand.[Next](pattern.Length)), "?")
+            pattern = pattern.Replace(pattern(rand.Next(pattern.Length)), "?")
         End If
 
-        If rand.[Next](2) = 0 Then
+        If rand.Next(2) = 0 Then
             ' Add "*" at the beginning
             pattern = "*" & pattern
         End If
 
-        If rand.[Next](2) = 0 Then
+        If rand.Next(2) = 0 Then
             ' Add "*" at the end
             pattern = pattern & "*"
         End If
 
         ' The And does not short-circuit, so Next(2) is always drawn. The length check keeps
         ' Next(1, Length) valid with at least one index to pick.
-        If rand.[Next](2) = 0 And pattern.Length > 2 Then
+        If rand.Next(2) = 0 And pattern.Length > 2 Then
             ' Add a character group somewhere in the pattern
-            Dim index As Integer = rand.[Next](1, pattern.Length) ' Avoid index 0 to prevent simplification to single character
+            Dim index As Integer = rand.Next(1, pattern.Length) ' Avoid index 0 to prevent simplification to single character
             Dim insertChar As Char = pattern(index)
             ' The chosen character is replaced by a one-character group of itself. For example,
             ' "abc" with index 1 becomes "a[b]c".
